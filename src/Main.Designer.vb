@@ -41,7 +41,7 @@ Partial Class Main
         Me.Settings1 = New System.Windows.Forms.TabPage()
         Me.Settings2 = New System.Windows.Forms.TabPage()
         Me.LabelSelPort = New System.Windows.Forms.Label()
-        Me.SerialPort1 = New System.IO.Ports.SerialPort(Me.components)
+        Me.SerialPort1 = New MonoSerialPort(Me.components)
         Me.UIRefreshTimer = New System.Windows.Forms.Timer(Me.components)
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.PLOpenButton = New System.Windows.Forms.Button()
@@ -419,7 +419,7 @@ Partial Class Main
     Friend WithEvents TabControlSetup As System.Windows.Forms.TabControl
     Friend WithEvents Settings1 As System.Windows.Forms.TabPage
     Friend WithEvents Settings2 As System.Windows.Forms.TabPage
-    Friend WithEvents SerialPort1 As System.IO.Ports.SerialPort
+    Friend WithEvents SerialPort1 As MonoSerialPort
     Friend WithEvents LabelSelPort As System.Windows.Forms.Label
     Friend WithEvents UIRefreshTimer As System.Windows.Forms.Timer
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip

@@ -1,0 +1,137 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Threading
+Imports Microsoft.Win32
+
+<Assembly: Apartment(ApartmentState.STA)>
+
+''' <summary>
+''' What the tests share: the program's own start, waiting while the UI thread pumps, a timer that
+''' answers each modal window the program opens (message boxes are recorded), and the serial line
+''' with the controller stand-in of stubs/ on it.
+''' </summary>
+<SetUpFixture>
+Public Class Harness
+    Public Const LinePort As String = "/dev/ttyUSB9"
+    Public Shared ReadOnly Messages As New List(Of String)
+    ''' <summary>The path typed into the next file dialog; Nothing cancels it.</summary>
+    Public Shared FileAnswer As String
+    Public Shared PreviewDone As Boolean
+    Private Shared WithEvents Answerer As System.Windows.Forms.Timer
+    Private Shared LineProcess As Process
+
+    <OneTimeSetUp>
+    Public Sub StartAnswerer()
+        Answerer = New System.Windows.Forms.Timer With {.Interval = 100, .Enabled = True}
+    End Sub
+
+    <OneTimeTearDown>
+    Public Sub StopLine()
+        Harness.Unplug()
+    End Sub
+
+    Private Shared Sub Answer(sender As Object, e As EventArgs) Handles Answerer.Tick
+        Dim hidden = BindingFlags.Instance Or BindingFlags.NonPublic
+        For Each form As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            If Not form.Visible Then Continue For
+            If form.GetType().Name = "MessageBoxForm" Then
+                SyncLock Messages
+                    Messages.Add(CStr(form.GetType().GetField("msgbox_text", hidden).GetValue(form)))
+                End SyncLock
+                form.BeginInvoke(New MethodInvoker(AddressOf form.Close))
+            ElseIf form.GetType().Name = "DialogForm" Then
+                Dim dialog = form.GetType().GetField("owner", hidden).GetValue(form)
+                Dim field = Function(name As String) GetType(FileDialog).GetField(name, hidden).GetValue(dialog)
+                If FileAnswer Is Nothing Then
+                    CType(field("cancelButton"), Button).PerformClick()
+                Else
+                    CType(field("fileNameComboBox"), ComboBox).Text = FileAnswer
+                    CType(field("openSaveButton"), Button).PerformClick()
+                End If
+            ElseIf TypeOf form Is PrintPreviewDialog AndAlso PreviewDone Then
+                form.Close()
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Sets the saved Port (Nothing removes it), then starts the program as its start does.</summary>
+    Public Shared Function StartProgram(Optional port As String = Nothing) As FenriNix.Main
+        Using key = Registry.CurrentUser.CreateSubKey("Software\DrareFen")
+            If port Is Nothing Then key.DeleteValue("Port", False) Else key.SetValue("Port", port)
+        End Using
+        Return StartAsSaved()
+    End Function
+
+    ''' <summary>Starts the program as its start does, with the settings as they were saved.</summary>
+    Public Shared Function StartAsSaved() As FenriNix.Main
+        Messages.Clear()
+        Dim app As New FenriNix.My.MyApplication()
+        Dim appType = GetType(Microsoft.VisualBasic.ApplicationServices.WindowsFormsApplicationBase)
+        Dim hidden = BindingFlags.Instance Or BindingFlags.NonPublic
+        appType.GetMethod("OnCreateMainForm", hidden).Invoke(app, Nothing)
+        Dim form = CType(appType.GetProperty("MainForm", hidden).GetValue(app), FenriNix.Main)
+        form.Show()
+        Pump(300)
+        Return form
+    End Function
+
+    Public Shared Sub Pump(milliseconds As Integer)
+        Dim until = DateTime.Now.AddMilliseconds(milliseconds)
+        While DateTime.Now < until
+            Application.DoEvents()
+            Thread.Sleep(10)
+        End While
+    End Sub
+
+    ''' <summary>Pumps until the condition holds; fails the test after the given seconds.</summary>
+    Public Shared Sub WaitFor(condition As Func(Of Boolean), what As String, Optional seconds As Integer = 15)
+        Dim until = DateTime.Now.AddSeconds(seconds)
+        While Not condition()
+            If DateTime.Now > until Then Assert.Fail("Timed out waiting for " & what)
+            Application.DoEvents()
+            Thread.Sleep(10)
+        End While
+    End Sub
+
+    Public Shared Sub WaitForMessage(text As String)
+        WaitFor(Function()
+                    SyncLock Messages
+                        Return Messages.Contains(text)
+                    End SyncLock
+                End Function, "message """ & text & """")
+    End Sub
+
+    Public Shared Function Display(form As FenriNix.Main) As String
+        Return form.UIDisplayListBox.Items(0).ToString() & "|" & form.UIDisplayListBox.Items(1).ToString()
+    End Function
+
+    ''' <summary>
+    ''' Links a pseudo-terminal at LinePort to the controller stand-in started with the comm version
+    ''' given, or to a program that never answers when commVersion is Nothing.
+    ''' </summary>
+    Public Shared Sub Plug(commVersion As String)
+        Unplug()
+        Dim stubs = Path.GetFullPath(Path.Combine(TestContext.CurrentContext.TestDirectory, "..", "..", "..", "..", "stubs"))
+        Dim device = If(commVersion Is Nothing, "sleep 600",
+                        "mono " & Path.Combine(stubs, "Controller", "bin", "Release", "net48", "Controller.exe") & " " & commVersion)
+        LineProcess = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & LinePort & " EXEC:""" & device & """") With {.UseShellExecute = False})
+        WaitFor(Function() File.Exists(LinePort), "the line at " & LinePort)
+        Thread.Sleep(500)
+    End Sub
+
+    Public Shared Sub Unplug()
+        If LineProcess IsNot Nothing AndAlso Not LineProcess.HasExited Then
+            LineProcess.Kill()
+            LineProcess.WaitForExit()
+        End If
+        LineProcess = Nothing
+    End Sub
+
+    Public Shared Sub SetField(target As Object, name As String, value As Object)
+        target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(target, value)
+    End Sub
+
+    Public Shared Function PrivateField(target As Object, name As String) As Object
+        Return target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(target)
+    End Function
+End Class
