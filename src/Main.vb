@@ -1158,7 +1158,7 @@ Public Class Main
                 DeviceCode = ReadListItemStr(1)
                 Input(1, DeviceVersion)  'reads device version
                 Input(1, DeviceCommVersion)  'reads comm version
-                PLHeaderSourceText = "Source: File ..\" & OpenFileDialog1.FileName.Substring(OpenFileDialog1.FileName.LastIndexOf("\") + 1)
+                PLHeaderSourceText = "Source: File ..\" & OpenFileDialog1.FileName.Substring(OpenFileDialog1.FileName.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
                 PLHeaderSourceToolTip = "Source: File " & OpenFileDialog1.FileName
                 PLHeaderChanged = True
 
@@ -1169,7 +1169,7 @@ Public Class Main
                 End While
                 ReadDataHexCount = ReadDataIndex
                 ' The file's folder becomes IniFolder, so the next dialog opens there.
-                IniFolder = OpenFileDialog1.FileName.Remove(OpenFileDialog1.FileName.LastIndexOf("\"))
+                IniFolder = OpenFileDialog1.FileName.Remove(OpenFileDialog1.FileName.LastIndexOf(IO.Path.DirectorySeparatorChar))
                 FileClose(1)
                 PLWriteButton.Enabled = True
                 If Brand = BrandType.BelvaRen Then
@@ -1273,7 +1273,7 @@ Public Class Main
                     FileClose(1)
                     DisplayLine(0) = "      SAVE"
                     DisplayLine(1) = "    COMPLETE"
-                    IniFolder = SaveFileDialog1.FileName.Remove(SaveFileDialog1.FileName.LastIndexOf("\"))
+                    IniFolder = SaveFileDialog1.FileName.Remove(SaveFileDialog1.FileName.LastIndexOf(IO.Path.DirectorySeparatorChar))
                 Else
                     DisplayLine(0) = "   SAVE FILE"
                     DisplayLine(1) = "   CANCELLED"

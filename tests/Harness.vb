@@ -87,7 +87,7 @@ Public Class Harness
     Public Shared Sub WaitFor(condition As Func(Of Boolean), what As String, Optional seconds As Integer = 15)
         Dim until = DateTime.Now.AddSeconds(seconds)
         While Not condition()
-            If DateTime.Now > until Then Assert.Fail("Timed out waiting for " & what)
+            If DateTime.Now > until Then Assert.Fail("Timed out waiting for " & what & "; messages: " & String.Join(" / ", Messages))
             Application.DoEvents()
             Thread.Sleep(10)
         End While
@@ -125,6 +125,11 @@ Public Class Harness
             LineProcess.WaitForExit()
         End If
         LineProcess = Nothing
+    End Sub
+
+    ''' <summary>Runs a button's Click handler, for a button that the program keeps disabled at that point.</summary>
+    Public Shared Sub RunHandler(form As Form, handler As String)
+        form.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, {form, EventArgs.Empty})
     End Sub
 
     Public Shared Sub SetField(target As Object, name As String, value As Object)
