@@ -130,6 +130,6 @@ Public Class DeviceTests
         Harness.SetField(form, "ReadDataHexCount", 1)
         Harness.RunHandler(form, "PLWriteButton_Click")
         Harness.WaitForMessage("Write operation timed out.")
-        Assert.That(Harness.Display(form), [Is].EqualTo("     WRITE|     FAILED"))
+        Harness.WaitFor(Function() Harness.Display(form) = "     WRITE|     FAILED", "WRITE FAILED")
     End Sub
 End Class

@@ -28,6 +28,7 @@ Public Class Harness
     <OneTimeTearDown>
     Public Sub StopLine()
         Harness.Unplug()
+        DropForms()
     End Sub
 
     Private Shared Sub Answer(sender As Object, e As EventArgs) Handles Answerer.Tick
@@ -65,6 +66,7 @@ Public Class Harness
     ''' <summary>Starts the program as its start does, with the settings as they were saved.</summary>
     Public Shared Function StartAsSaved() As FenriNix.Main
         Messages.Clear()
+        DropForms()
         Dim app As New FenriNix.My.MyApplication()
         Dim appType = GetType(Microsoft.VisualBasic.ApplicationServices.WindowsFormsApplicationBase)
         Dim hidden = BindingFlags.Instance Or BindingFlags.NonPublic
@@ -81,6 +83,13 @@ Public Class Harness
             Application.DoEvents()
             Thread.Sleep(10)
         End While
+    End Sub
+
+    ''' <summary>Disposes the other forms, as the end of a run of the program would.</summary>
+    Private Shared Sub DropForms()
+        FenriNix.My.MyProject.Forms.About = Nothing
+        FenriNix.My.MyProject.Forms.Print = Nothing
+        FenriNix.My.MyProject.Forms.Registration = Nothing
     End Sub
 
     ''' <summary>Pumps until the condition holds; fails the test after the given seconds.</summary>
