@@ -19,10 +19,13 @@ Public Class DeviceTests
         Return form
     End Function
 
+    Private Shared Sub Mouse(button As Button, eventName As String)
+        GetType(Control).GetMethod("On" & eventName, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(button, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+    End Sub
+
     Private Shared Sub Press(button As Button)
-        Dim args As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
-        GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(button, {args})
-        GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(button, {args})
+        Mouse(button, "MouseDown")
+        Mouse(button, "MouseUp")
     End Sub
 
     Private Shared Sub ReadAndWait(form As FenriNix.Main)
@@ -64,10 +67,9 @@ Public Class DeviceTests
     <Test>
     Public Sub HeldDownButtonRepeatsUntilReleased()
         Dim form = StartOnLine("C2.1")
-        Dim args As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
-        GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form.DownButton, {args})
+        Mouse(form.DownButton, "MouseDown")
         Harness.WaitFor(Function() Harness.Display(form) = "Ramp Up|20", "the held button to repeat")
-        GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form.DownButton, {args})
+        Mouse(form.DownButton, "MouseUp")
         Harness.Pump(1500)
         Dim stopped = Harness.Display(form)
         Harness.Pump(1500)

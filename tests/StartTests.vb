@@ -19,6 +19,14 @@ Public Class StartTests
     End Sub
 
     <Test>
+    Public Sub PortDropDownListsNoPortWhereNoComPortIsFound()
+        Dim form = Harness.StartProgram()
+        GetType(ComboBox).GetMethod("OnDropDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(form.PortComboBox, {EventArgs.Empty})
+        Assert.That(form.PortComboBox.Items.Cast(Of Object).Select(Function(i) i.ToString()), [Is].EqualTo({"No Ports"}))
+        Assert.That(form.PortComboBox.Text, [Is].EqualTo("Select Port"))
+    End Sub
+
+    <Test>
     Public Sub AboutShowsTheBrandTextsAndOkHidesItUntilShownAgain()
         Dim form = Harness.StartProgram()
         form.AboutButton.PerformClick()
