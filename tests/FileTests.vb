@@ -101,12 +101,14 @@ Public Class FileTests
     Public Sub PrintFillsTheHeaderAndPrints26RowsAPage()
         Dim form = Harness.StartProgram()
         Open(form, SettingsFile(30))
+        form.RegName = "Ada Lovelace"
+        form.RegCompany = "Analytical Engines"
         form.PLPrintButton.PerformClick()
         Dim print = FenriNix.My.MyProject.Forms.Print
         Assert.That(print.Visible)
         Assert.That(print.PrintTitleTextBox.Text, [Is].EqualTo("Setting 1"))
-        Assert.That(print.PrintUserTextBox.Text, [Is].EqualTo(form.RegName))
-        Assert.That(print.PrintCompanyTextBox.Text, [Is].EqualTo(form.RegCompany))
+        Assert.That(print.PrintUserTextBox.Text, [Is].EqualTo("Ada Lovelace"))
+        Assert.That(print.PrintCompanyTextBox.Text, [Is].EqualTo("Analytical Engines"))
         Assert.That(print.PrintDateTextBox.Text, [Is].EqualTo(Date.Today.ToShortDateString))
         Dim rowsPrinted As New List(Of Integer)
         AddHandler print.PrintDocument1.PrintPage, Sub(s, e) rowsPrinted.Add(CInt(Harness.PrivateField(print, "dataIndex")))
