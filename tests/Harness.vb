@@ -79,10 +79,7 @@ Public Class Harness
 
     Public Shared Sub Pump(milliseconds As Integer)
         Dim until = DateTime.Now.AddMilliseconds(milliseconds)
-        While DateTime.Now < until
-            Application.DoEvents()
-            Thread.Sleep(10)
-        End While
+        WaitFor(Function() DateTime.Now >= until, "the end of a pause")
     End Sub
 
     ''' <summary>Disposes the other forms, as the end of a run of the program would.</summary>
