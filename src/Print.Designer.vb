@@ -20,7 +20,7 @@ Partial Class Print
     Friend WithEvents LabelPrintCompany As System.Windows.Forms.Label
     Friend WithEvents LabelPrintUser As System.Windows.Forms.Label
     Friend WithEvents LabelPrintHeader As System.Windows.Forms.Label
-    Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
+    Friend WithEvents PrintDocument1 As MonoPrintDocument
     Friend WithEvents btnPrint As System.Windows.Forms.Button
     Friend WithEvents btnPreview As System.Windows.Forms.Button
 
@@ -33,7 +33,7 @@ Partial Class Print
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Print))
         Me.btnPrint = New System.Windows.Forms.Button()
-        Me.PrintDocument1 = New System.Drawing.Printing.PrintDocument()
+        Me.PrintDocument1 = New MonoPrintDocument()
         Me.btnPreview = New System.Windows.Forms.Button()
         Me.PrintDateTextBox = New System.Windows.Forms.TextBox()
         Me.PrintTitleTextBox = New System.Windows.Forms.TextBox()

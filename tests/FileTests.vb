@@ -119,6 +119,30 @@ Public Class FileTests
     End Sub
 
     <Test>
+    Public Sub PrintAfterPreviewSendsOneJobToThePrinter()
+        Dim form = Harness.StartProgram()
+        Open(form, SettingsFile(3))
+        form.PLPrintButton.PerformClick()
+        Dim print = FenriNix.My.MyProject.Forms.Print
+        AddHandler print.PrintDocument1.EndPrint, Sub(s, e) Harness.PreviewDone = True
+        Harness.PreviewDone = False
+        print.btnPreview.PerformClick()
+        Dim before = CompletedJobs()
+        form.PLPrintButton.PerformClick()
+        print.btnPrint.PerformClick()
+        Harness.WaitFor(Function() CompletedJobs() > before, "a completed job on the PDF queue")
+        Harness.Pump(2000)
+        Assert.That(CompletedJobs(), [Is].EqualTo(before + 1))
+    End Sub
+
+    Private Shared Function CompletedJobs() As Integer
+        Dim info As New ProcessStartInfo("lpstat", "-W completed -o PDF") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using lpstat = System.Diagnostics.Process.Start(info)
+            Return lpstat.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Length
+        End Using
+    End Function
+
+    <Test>
     Public Sub WrongRegistrationCodeGivesLiteWhichRefusesSaveAndPrint()
         Dim form = Harness.StartProgram()
         form.Brand = FenriNix.Main.BrandType.BelvaRen

@@ -14,11 +14,11 @@ Imports Microsoft.Win32
 Public Class Harness
     Public Const LinePort As String = "/dev/ttyUSB9"
     Public Shared ReadOnly Messages As New List(Of String)
-    ''' <summary>The path typed into the next file dialog; Nothing cancels it.</summary>
+    ''' <summary>The path typed into the next file dialog; Nothing cancels it. Print dialogs are answered OK.</summary>
     Public Shared FileAnswer As String
     Public Shared PreviewDone As Boolean
     Private Shared WithEvents Answerer As System.Windows.Forms.Timer
-    Private Shared LineProcess As Process
+    Private Shared LineProcess As System.Diagnostics.Process
 
     <OneTimeSetUp>
     Public Sub StartAnswerer()
@@ -42,6 +42,10 @@ Public Class Harness
                 form.BeginInvoke(New MethodInvoker(AddressOf form.Close))
             ElseIf form.GetType().Name = "DialogForm" Then
                 Dim dialog = form.GetType().GetField("owner", hidden).GetValue(form)
+                If TypeOf dialog Is PrintDialog Then
+                    CType(GetType(PrintDialog).GetField("accept_button", hidden).GetValue(dialog), Button).PerformClick()
+                    Continue For
+                End If
                 Dim field = Function(name As String) GetType(FileDialog).GetField(name, hidden).GetValue(dialog)
                 If FileAnswer Is Nothing Then
                     CType(field("cancelButton"), Button).PerformClick()
@@ -120,7 +124,7 @@ Public Class Harness
         Dim stubs = Path.GetFullPath(Path.Combine(TestContext.CurrentContext.TestDirectory, "..", "..", "..", "..", "stubs"))
         Dim device = If(commVersion Is Nothing, "sleep 600",
                         "mono " & Path.Combine(stubs, "Controller", "bin", "Release", "net48", "Controller.exe") & " " & commVersion)
-        LineProcess = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & LinePort & " EXEC:""" & device & """") With {.UseShellExecute = False})
+        LineProcess = System.Diagnostics.Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & LinePort & " EXEC:""" & device & """") With {.UseShellExecute = False})
         WaitFor(Function() File.Exists(LinePort), "the line at " & LinePort)
         Thread.Sleep(500)
     End Sub

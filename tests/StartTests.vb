@@ -1,6 +1,7 @@
+Imports System.IO
 Imports Microsoft.Win32
 
-''' <summary>Jobs 1 (without a device), 9 and 14: the start, About and Close.</summary>
+''' <summary>Jobs 1 (without a device), 9, 12 and 14: the start, About, Help and Close.</summary>
 <TestFixture>
 Public Class StartTests
     <TearDown>
@@ -42,6 +43,28 @@ Public Class StartTests
         form.AboutButton.PerformClick()
         Assert.That(about.Visible)
         about.OKButton.PerformClick()
+    End Sub
+
+    <Test>
+    Public Sub HelpHandsTheBrandsHelpFileToTheDesktopsOpener()
+        Dim opener = Path.Combine(Path.GetTempPath(), "fenrinix-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(opener)
+        File.WriteAllText(Path.Combine(opener, "xdg-open"), "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > """ & opener & "/opened""" & vbLf)
+        System.Diagnostics.Process.Start("chmod", "+x " & Path.Combine(opener, "xdg-open")).WaitForExit()
+        Dim searchPath = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", opener & Path.PathSeparator & searchPath)
+        Try
+            Dim form = Harness.StartProgram()
+            form.HelpButton.PerformClick()
+            Harness.WaitFor(Function() File.Exists(Path.Combine(opener, "opened")), "xdg-open")
+            Dim opened = File.ReadAllText(Path.Combine(opener, "opened"))
+            Assert.That(opened, [Is].EqualTo(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "help", "ELRANO SAM Quick Start Guide.pdf")))
+            Assert.That(File.Exists(opened))
+            Harness.Pump(300)
+            Assert.That(form.Visible And Not form.IsDisposed)
+        Finally
+            Environment.SetEnvironmentVariable("PATH", searchPath)
+        End Try
     End Sub
 
     <Test>
