@@ -49,7 +49,7 @@ Public Class StartTests
     Public Sub HelpHandsTheBrandsHelpFileToTheDesktopsOpener()
         Dim opener = Path.Combine(Path.GetTempPath(), "fenrinix-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(opener)
-        File.WriteAllText(Path.Combine(opener, "xdg-open"), "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > """ & opener & "/opened""" & vbLf)
+        File.WriteAllText(Path.Combine(opener, "xdg-open"), "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > """ & opener & "/out"" && mv """ & opener & "/out"" """ & opener & "/opened""" & vbLf)
         System.Diagnostics.Process.Start("chmod", "+x " & Path.Combine(opener, "xdg-open")).WaitForExit()
         Dim searchPath = Environment.GetEnvironmentVariable("PATH")
         Environment.SetEnvironmentVariable("PATH", opener & Path.PathSeparator & searchPath)
