@@ -47,6 +47,32 @@ Public Class DeviceTests
         Assert.That(form.ScanDeviceCommVersion, [Is].EqualTo(commVersion))
     End Sub
 
+    <TestCase("C2.1", False)>
+    <TestCase("P1.0", True)>
+    Public Sub PortDropDownFindsTheComPortsAndConnectsOnlyToOneNotInUse(commVersion As String, provalve As Boolean)
+        Harness.Plug(commVersion)
+        System.Diagnostics.Process.Start("ln", "-sf /nonexistent /dev/COM8").WaitForExit()
+        Try
+            Dim form = Harness.StartProgram()
+            Dim choose = Sub(index As Integer)
+                             For Each handler In {"OnDropDown", "OnDropDownClosed"}
+                                 If handler = "OnDropDownClosed" Then form.PortComboBox.SelectedIndex = index
+                                 GetType(ComboBox).GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form.PortComboBox, {EventArgs.Empty})
+                             Next
+                         End Sub
+            choose(0)
+            Harness.WaitForMessage("The selected port is already in use.  Please select a different port.")
+            Assert.That(form.SerialPort1.IsOpen, [Is].False)
+            choose(1)
+            Assert.That(form.PortComboBox.Items.Cast(Of Object).Select(Function(i) i.ToString()), [Is].EqualTo({"COM8 Is In Use", "EC-210 on " & Harness.LinePort}))
+            Harness.WaitFor(Function() Harness.Display(form) = "Gain|50", "the device's screen")
+            Assert.That(form.SerialPort1.PortName, [Is].EqualTo(Harness.LinePort))
+            Assert.That(Harness.PrivateField(form, "ProvalveMode"), [Is].EqualTo(provalve))
+        Finally
+            IO.File.Delete("/dev/COM8")
+        End Try
+    End Sub
+
     <Test>
     Public Sub KeypadMovesThroughTheMenuAndEditsAnUnlockedSetting()
         Dim form = StartOnLine("C2.1")

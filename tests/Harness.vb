@@ -12,7 +12,8 @@ Imports Microsoft.Win32
 ''' </summary>
 <SetUpFixture>
 Public Class Harness
-    Public Const LinePort As String = "/dev/ttyUSB9"
+    ''' <summary>The line's port as the program names it; the pseudo-terminal is linked at /dev/COM9.</summary>
+    Public Const LinePort As String = "COM9"
     Public Shared ReadOnly Messages As New List(Of String)
     ''' <summary>The path typed into the next file dialog; Nothing cancels it. Print dialogs are answered OK.</summary>
     Public Shared FileAnswer As String
@@ -116,7 +117,7 @@ Public Class Harness
     End Function
 
     ''' <summary>
-    ''' Links a pseudo-terminal at LinePort to the controller stand-in started with the comm version
+    ''' Links a pseudo-terminal at /dev/LinePort to the controller stand-in started with the comm version
     ''' given, or to a program that never answers when commVersion is Nothing.
     ''' </summary>
     Public Shared Sub Plug(commVersion As String)
@@ -124,8 +125,8 @@ Public Class Harness
         Dim stubs = Path.GetFullPath(Path.Combine(TestContext.CurrentContext.TestDirectory, "..", "..", "..", "..", "stubs"))
         Dim device = If(commVersion Is Nothing, "sleep 600",
                         "mono " & Path.Combine(stubs, "Controller", "bin", "Release", "net48", "Controller.exe") & " " & commVersion)
-        LineProcess = System.Diagnostics.Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & LinePort & " EXEC:""" & device & """") With {.UseShellExecute = False})
-        WaitFor(Function() File.Exists(LinePort), "the line at " & LinePort)
+        LineProcess = System.Diagnostics.Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=/dev/" & LinePort & " EXEC:""" & device & """") With {.UseShellExecute = False})
+        WaitFor(Function() File.Exists("/dev/" & LinePort), "the line at /dev/" & LinePort)
         Thread.Sleep(500)
     End Sub
 
@@ -134,6 +135,7 @@ Public Class Harness
             LineProcess.Kill()
             LineProcess.WaitForExit()
         End If
+        File.Delete("/dev/" & LinePort)
         LineProcess = Nothing
     End Sub
 

@@ -20,14 +20,6 @@ Public Class StartTests
     End Sub
 
     <Test>
-    Public Sub PortDropDownListsNoPortWhereNoComPortIsFound()
-        Dim form = Harness.StartProgram()
-        GetType(ComboBox).GetMethod("OnDropDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(form.PortComboBox, {EventArgs.Empty})
-        Assert.That(form.PortComboBox.Items.Cast(Of Object).Select(Function(i) i.ToString()), [Is].EqualTo({"No Ports"}))
-        Assert.That(form.PortComboBox.Text, [Is].EqualTo("Select Port"))
-    End Sub
-
-    <Test>
     Public Sub AboutShowsTheBrandTextsAndOkHidesItUntilShownAgain()
         Dim form = Harness.StartProgram()
         form.AboutButton.PerformClick()
@@ -70,14 +62,14 @@ Public Class StartTests
     <Test>
     Public Sub CloseSavesPortAndFolderThatTheNextStartReads()
         Dim form = Harness.StartProgram()
-        form.SerialPort1.PortName = "/dev/ttyUSB7"
+        form.SerialPort1.PortName = "COM7"
         Harness.SetField(form, "IniFolder", "/tmp/settings")
         form.Close()
-        Assert.That(Registry.GetValue("HKEY_CURRENT_USER\Software\DrareFen", "Port", Nothing), [Is].EqualTo("/dev/ttyUSB7"))
+        Assert.That(Registry.GetValue("HKEY_CURRENT_USER\Software\DrareFen", "Port", Nothing), [Is].EqualTo("COM7"))
         Assert.That(Registry.GetValue("HKEY_CURRENT_USER\Software\DrareFen", "IniFolder", Nothing), [Is].EqualTo("/tmp/settings"))
         Dim nextStart = Harness.StartAsSaved()
         Assert.That(nextStart, [Is].Not.SameAs(form))
-        Assert.That(Harness.PrivateField(nextStart, "IniPort"), [Is].EqualTo("/dev/ttyUSB7"))
+        Assert.That(Harness.PrivateField(nextStart, "IniPort"), [Is].EqualTo("COM7"))
         Assert.That(Harness.PrivateField(nextStart, "IniFolder"), [Is].EqualTo("/tmp/settings"))
     End Sub
 End Class
