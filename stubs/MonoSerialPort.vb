@@ -1,4 +1,4 @@
-' Stand-in for two members of Mono's System.IO.Ports.SerialPort that fails here: its ReadExisting waits
+' Stand-in for two members of Mono's System.IO.Ports.SerialPort that fail here: its ReadExisting waits
 ' (with the read time-out, infinite by default) until data comes when nothing is buffered, where the
 ' .NET Framework returns "" at once. Main's timer polls the line with ReadExisting every 100 ms, so
 ' under Mono it would hang on a quiet line. PortName takes and gives a port's name as MonoPorts lists it

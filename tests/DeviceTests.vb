@@ -54,11 +54,11 @@ Public Class DeviceTests
         System.Diagnostics.Process.Start("ln", "-sf /nonexistent /dev/COM8").WaitForExit()
         Try
             Dim form = Harness.StartProgram()
+            Dim raise = Sub(handler As String) GetType(ComboBox).GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form.PortComboBox, {EventArgs.Empty})
             Dim choose = Sub(index As Integer)
-                             For Each handler In {"OnDropDown", "OnDropDownClosed"}
-                                 If handler = "OnDropDownClosed" Then form.PortComboBox.SelectedIndex = index
-                                 GetType(ComboBox).GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form.PortComboBox, {EventArgs.Empty})
-                             Next
+                             raise("OnDropDown")
+                             form.PortComboBox.SelectedIndex = index
+                             raise("OnDropDownClosed")
                          End Sub
             choose(0)
             Harness.WaitForMessage("The selected port is already in use.  Please select a different port.")
