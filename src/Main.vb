@@ -134,6 +134,11 @@ Public Class Main
     Private ReadPreviousParam As String
     Private ReadSearchTemp As String
     Private ReadSearchIndex As Integer
+    ''' <summary>
+    ''' True while a tick waits in Invoke for the UI thread. The ticks that come meanwhile skip
+    ''' their work, so two ticks never parse into the shared fields at once.
+    ''' </summary>
+    Private WaitingForUI As Boolean
 
     Private WriteTime As Integer
     Private WriteInProgress As Boolean
@@ -327,6 +332,9 @@ Public Class Main
         If Watchdog > 10000 Then
             Watchdog = 10000
         End If
+        If WaitingForUI Then
+            Exit Sub
+        End If
 
         ' Priority is set on whichever pool thread runs this tick, every tick.
         System.Threading.Thread.CurrentThread.Priority = Threading.ThreadPriority.Highest
@@ -466,11 +474,13 @@ Public Class Main
                                     ParameterListIndex = 0
                                     ReadSearchIndex = 0
                                     Dim PListClearCall As New PListClearItemsCall(AddressOf Me.PListClearItems)
+                                    WaitingForUI = True
                                     Try
                                         Me.Invoke(PListClearCall)
                                     Catch
                                         Console.WriteLine("PListClearItems invoke failed")
                                     End Try
+                                    WaitingForUI = False
                                     If ProvalveMode Then
                                         NextCommand = "~R"
                                     Else
@@ -541,6 +551,7 @@ Public Class Main
                                     ' create a duplicate row.
                                     If Not ReadListItemStr(0).Equals(ReadPreviousParam) Then
                                         Dim PListAddCall As New PListAddItemCall(AddressOf Me.PListAddItem)
+                                        WaitingForUI = True
                                         Try
                                             ReadListViewItem = New ListViewItem(ReadListItemStr)
                                             ' The ListView belongs to the UI thread and this
@@ -550,6 +561,7 @@ Public Class Main
                                         Catch
                                             Console.WriteLine("PListAddItem invoke failed")
                                         End Try
+                                        WaitingForUI = False
                                     End If
                                     ReadPreviousParam = ReadListItemStr(0)
                                     NextCommand = "U^-"
@@ -774,8 +786,8 @@ Public Class Main
                     TimeSinceLastTX = 0
                     Watchdog = 0
                     j = 0
-                    ' Watchdog is reset each time "-" is queued, so the 20-tick limit, about 2
-                    ' seconds, counts from the last "-" rather than from the start.
+                    ' The 20-tick limit, about 2 seconds, counts from the start, so a device that
+                    ' never stops sending is given up on and listed as Unknown.
                     While Watchdog < MaxPorts And ReadyForRead = False
                         If TimeSinceLastRX > 2 Then  'sends - command to device until it stops sending - this is needed for Setup programs that were interrupted
                             ReadyForRead = True
@@ -783,7 +795,6 @@ Public Class Main
                             NextCommand = "-"
                             TimeSinceLastTX = 0
                             TimeSinceLastRX = 0
-                            Watchdog = 0
                         End If
                     End While
 
@@ -848,7 +859,7 @@ Public Class Main
     ''' against it.
     ''' </summary>
     Private Sub Main_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        CommTimer.Change(0, System.Threading.Timeout.Infinite)
+        CommTimer.Change(System.Threading.Timeout.Infinite, System.Threading.Timeout.Infinite)
         CommTimer.Dispose()
         If Brand = BrandType.BelvaRen Then
             ' Only non-empty values are written, so a blank field never clears a stored one.
@@ -1028,8 +1039,8 @@ Public Class Main
         End Try
 
         ' An "In Use" entry is refused and the previous selection restored. If there was no
-        ' previous selection, the combo is reset.
-        If PortComboBox.SelectedIndex > -1 Then
+        ' previous selection, the combo is reset. The "No Ports" entry is no port and selects none.
+        If PortComboBox.SelectedIndex > -1 And PortComboBox.SelectedItem <> "No Ports" Then
             PCheck = PortNames(PortComboBox.SelectedIndex).Contains("In Use")
             If PCheck Then
                 If SelectedPortIndex > -1 Then
@@ -1111,7 +1122,16 @@ Public Class Main
     End Sub
 
     Private Sub PLOpenButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PLOpenButton.Click
-        OpenWTF()
+        ' A file that ends before its layout does is refused like one of another format, and
+        ' closed, so the next open or save can use file number 1 again.
+        Try
+            OpenWTF()
+        Catch ex As IO.EndOfStreamException
+            FileClose(1)
+            MessageBox.Show("The selected file is not the correct format.", "File Open Failure", MessageBoxButtons.OK)
+            DisplayLine(0) = "   FILE OPEN"
+            DisplayLine(1) = "    FAILED"
+        End Try
     End Sub
 
     ''' <summary>
@@ -1301,12 +1321,14 @@ Public Class Main
                 DisplayLine(1) = "     DATA..."
                 If PortConnected And ProvalveMode Then
                     ' In Provalve mode "-" is sent every five ticks until the device has been
-                    ' quiet for two ticks, so the write starts on a quiet line.
-                    While (TimeSinceLastRX < 2)  'wait for menu search to end
+                    ' quiet for two ticks, so the write starts on a quiet line. After ten tries,
+                    ' about five seconds, the write goes out anyway and its time-out reports it.
+                    While (TimeSinceLastRX < 2) And i < 10  'wait for menu search to end
                         NextCommand = "-"
                         Watchdog = 0
                         While Watchdog < 5
                         End While
+                        i = i + 1
                     End While
                 End If
                 DataStr = Chr(13) & Chr(2)

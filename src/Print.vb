@@ -196,6 +196,7 @@ Public Class Print
         If (dialog.ShowDialog() = Windows.Forms.DialogResult.OK) Then
             PrintDocument1.Print()
         End If
+        dialog.Dispose()
     End Sub
 
     Private Sub btnPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPreview.Click

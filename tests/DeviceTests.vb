@@ -1,3 +1,4 @@
+Imports System.IO
 Imports System.Reflection
 
 ''' <summary>
@@ -28,10 +29,20 @@ Public Class DeviceTests
         Mouse(button, "MouseUp")
     End Sub
 
-    Private Shared Sub ReadAndWait(form As FenriNix.Main)
+    ''' <summary>Reads; once the first row is in, the UI thread is kept busy for the time given, as a slow redraw would.</summary>
+    Private Shared Sub ReadAndWait(form As FenriNix.Main, Optional busyMilliseconds As Integer = 0)
         form.PLReadButton.PerformClick()
         Assert.That(String.Join("|", CType(Harness.PrivateField(form, "DisplayLine"), String()).Take(2)), [Is].EqualTo(" Searching for| top of list..."))
+        Harness.WaitFor(Function() form.ParameterListView.Items.Count > 0, "the first row")
+        Threading.Thread.Sleep(busyMilliseconds)
         Harness.WaitFor(Function() form.PLWriteButton.Enabled AndAlso form.ReadStatus = FenriNix.Main.ReadStatusType.NotReading, "the read to end", 30)
+    End Sub
+
+    ''' <summary>Opens the port drop-down, which scans the ports, and chooses the entry given.</summary>
+    Private Shared Sub Choose(form As FenriNix.Main, index As Integer)
+        GetType(ComboBox).GetMethod("OnDropDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form.PortComboBox, {EventArgs.Empty})
+        form.PortComboBox.SelectedIndex = index
+        GetType(ComboBox).GetMethod("OnDropDownClosed", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form.PortComboBox, {EventArgs.Empty})
     End Sub
 
     Private Shared Function Rows(form As FenriNix.Main) As String
@@ -54,16 +65,10 @@ Public Class DeviceTests
         System.Diagnostics.Process.Start("ln", "-sf /nonexistent /dev/COM8").WaitForExit()
         Try
             Dim form = Harness.StartProgram()
-            Dim raise = Sub(handler As String) GetType(ComboBox).GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form.PortComboBox, {EventArgs.Empty})
-            Dim choose = Sub(index As Integer)
-                             raise("OnDropDown")
-                             form.PortComboBox.SelectedIndex = index
-                             raise("OnDropDownClosed")
-                         End Sub
-            choose(0)
+            Choose(form, 0)
             Harness.WaitForMessage("The selected port is already in use.  Please select a different port.")
             Assert.That(form.SerialPort1.IsOpen, [Is].False)
-            choose(1)
+            Choose(form, 1)
             Assert.That(form.PortComboBox.Items.Cast(Of Object).Select(Function(i) i.ToString()), [Is].EqualTo({"COM8 Is In Use", "EC-210 on " & Harness.LinePort}))
             Harness.WaitFor(Function() Harness.Display(form) = "Gain|50", "the device's screen")
             Assert.That(form.SerialPort1.PortName, [Is].EqualTo(Harness.LinePort))
@@ -106,8 +111,9 @@ Public Class DeviceTests
     <TestCase("P1.0")>
     Public Sub ReadFillsTheListWithEveryItemAndEnablesWriteSaveAndPrint(commVersion As String)
         Dim form = StartOnLine(commVersion)
-        ReadAndWait(form)
+        ReadAndWait(form, 1500)
         Assert.That(Rows(form), [Is].EqualTo("Version=1.07;Gain=50;Offset=10;Ramp Up=20;Ramp Down=20;Dither=5;Deadband=3"))
+        Assert.That(Harness.Messages, [Is].Empty)
         Assert.That(form.LabelPLDevice.Text, [Is].EqualTo("Device: EC-210"))
         Assert.That(form.LabelPLversion.Text, [Is].EqualTo("Version: 1.07"))
         Assert.That(form.LabelPLsource.Text, [Is].EqualTo("Source: EC-210 on " & Harness.LinePort))
@@ -136,8 +142,11 @@ Public Class DeviceTests
     End Sub
 
     <Test>
-    Public Sub ReadAndWriteRefuseWithoutADevice()
+    Public Sub ReadWriteAndNoPortsRefuseWithoutADevice()
         Dim form = Harness.StartProgram()
+        Choose(form, 0)
+        Assert.That(form.PortComboBox.Items.Cast(Of Object).Select(Function(i) i.ToString()), [Is].EqualTo({"No Ports"}))
+        Assert.That(form.SerialPort1.IsOpen, [Is].False)
         form.PLReadButton.PerformClick()
         Harness.WaitForMessage("Device is not connected.")
         Harness.RunHandler(form, "PLWriteButton_Click")
@@ -159,5 +168,31 @@ Public Class DeviceTests
         Harness.RunHandler(form, "PLWriteButton_Click")
         Harness.WaitForMessage("Write operation timed out.")
         Harness.WaitFor(Function() Harness.Display(form) = "     WRITE|     FAILED", "WRITE FAILED")
+    End Sub
+
+    <Test>
+    Public Sub DeviceThatNeverStopsSendingIsListedAsUnknownAndAProvalveWriteToItTimesOut()
+        Dim chatter = Path.Combine(Path.GetTempPath(), "fenrinix-chatter.sh")
+        File.WriteAllText(chatter, "while :; do printf '\fSearching\r'; sleep 0.1; done" & vbLf)
+        Harness.PlugDevice("sh " & chatter)
+        Dim form = Harness.StartProgram()
+        Dim rescued = False
+        ' Ends a wait that would never end, as the device falling quiet would, so the test can fail.
+        Using rescue As New System.Threading.Timer(Sub()
+                                                       rescued = True
+                                                       Harness.Unplug()
+                                                       form.ReadyForRead = True
+                                                       Harness.SetField(form, "TimeSinceLastRX", 10)
+                                                   End Sub, Nothing, 25000, Threading.Timeout.Infinite)
+            Choose(form, 0)
+            Assert.That(form.PortComboBox.Items.Cast(Of Object).Select(Function(i) i.ToString()), [Is].EqualTo({"Unknown on " & Harness.LinePort}))
+            Assert.That(form.SerialPort1.IsOpen)
+            Harness.SetField(form, "ProvalveMode", True)
+            form.ParameterListView.Items.Add(New ListViewItem({"Gain", "50"}))
+            Harness.SetField(form, "ReadDataHexCount", 1)
+            Harness.RunHandler(form, "PLWriteButton_Click")
+            Harness.WaitForMessage("Write operation timed out.")
+        End Using
+        Assert.That(rescued, [Is].False)
     End Sub
 End Class

@@ -64,7 +64,7 @@ Public Class FileTests
     End Sub
 
     <Test>
-    Public Sub OpenRefusesAnotherFormatAndKeepsTheList()
+    Public Sub OpenRefusesAnotherFormatOrATruncatedFileAndOpensTheNextOne()
         Dim form = Harness.StartProgram()
         Open(form, SettingsFile(2))
         Dim opened = Contents(form)
@@ -74,6 +74,13 @@ Public Class FileTests
         Harness.WaitForMessage("The selected file is not the correct format.")
         Assert.That(Contents(form), [Is].EqualTo(opened))
         Harness.WaitFor(Function() Harness.Display(form) = "   FILE OPEN|    FAILED", "FILE OPEN FAILED")
+        Dim truncated = Path.Combine(Folder, "truncated.wtf")
+        File.WriteAllLines(truncated, File.ReadAllLines(SettingsFile(2)).Take(2))
+        Harness.Messages.Clear()
+        Open(form, truncated)
+        Harness.WaitForMessage("The selected file is not the correct format.")
+        Open(form, SettingsFile(2))
+        Assert.That(Contents(form), [Is].EqualTo(opened))
     End Sub
 
     <Test>
@@ -119,14 +126,18 @@ Public Class FileTests
     End Sub
 
     <Test>
-    Public Sub PrintAfterPreviewSendsOneJobToThePrinter()
+    Public Sub PreviewShowsThePagesEachTimeAndAPrintAfterItSendsOneJobToThePrinter()
         Dim form = Harness.StartProgram()
         Open(form, SettingsFile(3))
-        form.PLPrintButton.PerformClick()
         Dim print = FenriNix.My.MyProject.Forms.Print
         AddHandler print.PrintDocument1.EndPrint, Sub(s, e) Harness.PreviewDone = True
-        Harness.PreviewDone = False
-        print.btnPreview.PerformClick()
+        For Each time In {1, 2}
+            form.PLPrintButton.PerformClick()
+            Harness.PreviewDone = False
+            Harness.PreviewPages = 0
+            print.btnPreview.PerformClick()
+            Assert.That(Harness.PreviewPages, [Is].EqualTo(1), "preview " & time)
+        Next
         Dim before = CompletedJobs()
         form.PLPrintButton.PerformClick()
         print.btnPrint.PerformClick()

@@ -18,6 +18,8 @@ Public Class Harness
     ''' <summary>The path typed into the next file dialog; Nothing cancels it. Print dialogs are answered OK.</summary>
     Public Shared FileAnswer As String
     Public Shared PreviewDone As Boolean
+    ''' <summary>How many pages the last print preview closed here showed.</summary>
+    Public Shared PreviewPages As Integer
     Private Shared WithEvents Answerer As System.Windows.Forms.Timer
     Private Shared LineProcess As System.Diagnostics.Process
 
@@ -55,6 +57,8 @@ Public Class Harness
                     CType(field("openSaveButton"), Button).PerformClick()
                 End If
             ElseIf TypeOf form Is PrintPreviewDialog AndAlso PreviewDone Then
+                Dim preview = form.Controls.OfType(Of PrintPreviewControl)().First()
+                PreviewPages = CType(GetType(PrintPreviewControl).GetField("page_infos", hidden).GetValue(preview), Array).Length
                 form.Close()
             End If
         Next
@@ -121,10 +125,14 @@ Public Class Harness
     ''' given, or to a program that never answers when commVersion is Nothing.
     ''' </summary>
     Public Shared Sub Plug(commVersion As String)
-        Unplug()
         Dim stubs = Path.GetFullPath(Path.Combine(TestContext.CurrentContext.TestDirectory, "..", "..", "..", "..", "stubs"))
-        Dim device = If(commVersion Is Nothing, "sleep 600",
-                        "mono " & Path.Combine(stubs, "Controller", "bin", "Release", "net48", "Controller.exe") & " " & commVersion)
+        PlugDevice(If(commVersion Is Nothing, "sleep 600",
+                      "mono " & Path.Combine(stubs, "Controller", "bin", "Release", "net48", "Controller.exe") & " " & commVersion))
+    End Sub
+
+    ''' <summary>Links a pseudo-terminal at /dev/LinePort to the device command given.</summary>
+    Public Shared Sub PlugDevice(device As String)
+        Unplug()
         LineProcess = System.Diagnostics.Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=/dev/" & LinePort & " EXEC:""" & device & """") With {.UseShellExecute = False})
         WaitFor(Function() File.Exists("/dev/" & LinePort), "the line at /dev/" & LinePort)
         Thread.Sleep(500)
