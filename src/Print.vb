@@ -215,6 +215,7 @@ Public Class Print
         ' Set before ShowDialog because the preview renders the pages during the dialog.
         numberOfPages = Math.Ceiling((Main.ParameterListView.Items.Count) / numberOfEntriesPerPage)
         preview.ShowDialog()
+        preview.Dispose()
 
 
     End Sub
