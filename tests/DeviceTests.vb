@@ -173,7 +173,7 @@ Public Class DeviceTests
     <Test>
     Public Sub DeviceThatNeverStopsSendingIsListedAsUnknownAndAProvalveWriteToItTimesOut()
         Dim chatter = Path.Combine(Path.GetTempPath(), "fenrinix-chatter.sh")
-        File.WriteAllText(chatter, "while :; do printf '\fSearching\r'; sleep 0.1; done" & vbLf)
+        File.WriteAllText(chatter, "while printf '\fSearching\r'; do sleep 0.1; done" & vbLf)
         Harness.PlugDevice("sh " & chatter)
         Dim form = Harness.StartProgram()
         Dim rescued = False
