@@ -54,12 +54,12 @@ Public Class Main
     Public CommTimer As Timer
     Public CTime As Integer
     Public Watchdog As Integer
-    Private pop As Drawing.Graphics = Me.CreateGraphics()
+    Private FormGraphics As Drawing.Graphics = Me.CreateGraphics()
     ''' <summary>
     ''' DPI relative to 96. At 144 DPI the scale is 1.5, so the 120 pixel display panel becomes 180.
     ''' </summary>
-    Private ScaleX As Single = pop.DpiX / 96
-    Private ScaleY As Single = pop.DpiY / 96
+    Private ScaleX As Single = FormGraphics.DpiX / 96
+    Private ScaleY As Single = FormGraphics.DpiY / 96
 
     Private Const MaxPorts = 20
 
