@@ -24,7 +24,7 @@ Public Class Print
     ''' 26 rows of 30 units starting at y=205 end at y=985, just above the page footer drawn at
     ''' y=1000.
     ''' </summary>
-    Private NumberOfEntriesPerPage As Integer = 26
+    Private numberOfEntriesPerPage As Integer = 26
 
     ''' <summary>
     ''' Index of the next list row to print; it carries over from one page to the next within a
@@ -229,14 +229,12 @@ Public Class Print
     ''' cancelled or an exception is thrown.
     ''' </summary>
     Public Function print() As Boolean
-        Dim preview As New PrintPreviewDialog
         Dim totalNumberOfEntries As Integer = Main.ParameterListView.Items.Count
         Try
-            preview.Document = PrintDocument1
             numberOfPages = Math.Ceiling((totalNumberOfEntries) / numberOfEntriesPerPage)
-            Dim printEnabled = New PrintDialog
-            printEnabled.Document = PrintDocument1
-            If (printEnabled.ShowDialog() = Windows.Forms.DialogResult.OK) Then
+            Dim dialog = New PrintDialog
+            dialog.Document = PrintDocument1
+            If (dialog.ShowDialog() = Windows.Forms.DialogResult.OK) Then
                 PrintDocument1.Print()
                 print = True
             End If
