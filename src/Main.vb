@@ -746,7 +746,7 @@ Public Class Main
     Private Sub PortScan()
         Dim CountPort As Integer = 0
         Dim PrevWatchdog As Integer
-        Dim Now1, Now2 As DateTime
+        Dim Now1 As DateTime
         Dim Tdif As Integer
         Dim i, j As Integer
         PortScanRead = True
@@ -1139,9 +1139,6 @@ Public Class Main
     ''' device version, comm version, and one hex line per record until end of file.
     ''' </summary>
     Private Sub OpenWTF()  'displays open file dialog and reads selected file
-        Dim i As Integer
-        Dim DataFilePath As String = ""
-
         OpenFileDialog1.FileName = ""
         ReadDataIndex = 0
         If IniFolder <> "" Then
@@ -1248,7 +1245,6 @@ Public Class Main
     End Sub
 
     Private Sub PLPrintButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PLPrintButton.Click
-        Dim printform As New Print
         If (RegistrationLevel > RegistrationType.Lite) Or (Brand = BrandType.Sun) Or (Brand = BrandType.ELRANO) Then
             If ParameterListView.Items.Count > 0 Then
                 Print.Show()
@@ -1265,8 +1261,8 @@ Public Class Main
     ''' pairs, an empty line, the three identity fields, then ReadDataHexCount hex lines.
     ''' </summary>
     Private Sub PLSaveButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PLSaveButton.Click
-        Dim DataStr, ItemStr, SubItemStr1, SubItemStr2 As String
-        Dim i, j As Integer
+        Dim SubItemStr1, SubItemStr2 As String
+        Dim j As Integer
         Dim SaveListViewItem As ListViewItem
         If (RegistrationLevel > RegistrationType.Lite) Or (Brand = BrandType.Sun) Or (Brand = BrandType.ELRANO) Then
             If ParameterListView.Items.Count > 0 Then
