@@ -35,7 +35,7 @@ Public Class Main
         ELRANO = 3
         HCTlite = 4
     End Enum
-    Public Delegate Sub UIDisplayUdateCall(ByVal line As Integer, ByVal str As String)
+    Public Delegate Sub UIDisplayUpdateCall(ByVal line As Integer, ByVal str As String)
     Public Delegate Sub PListClearItemsCall()
     Public Delegate Sub PListAddItemCall(ByVal item As System.Windows.Forms.ListViewItem)
     ''' <summary>
@@ -404,7 +404,7 @@ Public Class Main
                             End If
                         End If
 
-                        If ReadStatus > 0 Then
+                        If ReadStatus > ReadStatusType.NotReading Then
                             BuildDisplayLine = ""
                             ReadStatus = ReadStatusType.ReadDataHex
                         End If
@@ -414,7 +414,7 @@ Public Class Main
                         ' During a port scan, ETX ends the identity read. During a full read it
                         ' stores the last hex line, fixes ReadDataHexCount and moves on to walking
                         ' the parameter list.
-                        If ReadStatus > 0 Then
+                        If ReadStatus > ReadStatusType.NotReading Then
                             If PortScanRead Then
                                 ReadStatus = ReadStatusType.NotReading
                             Else
